@@ -1024,6 +1024,7 @@ Bad:                Entrant = "  FIX THESE MANUALLY"
                     & "If this is correct click 'OK', otherwise click 'Cancel' and select the relevant folder."
             Depth = 3
         End If
+        If MsgBox(S, MsgBoxStyle.Question + MsgBoxStyle.OKCancel, "Check Input Folder") = MsgBoxResult.Cancel Then Return False
         Return True
     End Function
 

@@ -108,21 +108,23 @@ Public Class Dialogs
         For Each Dialog As Form In Application.OpenForms.Cast(Of Form).ToArray()
             If Dialog.Modal AndAlso Dialog.Visible AndAlso m_Answered.Add(Dialog) Then
                 Seen.Add(TextOf(Dialog))
-                Dim Button As String = m_Answer(Dialog).ToString()
-                Press(Dialog, Button)
+                ' A dialog without the button asked for is closed, so a run that asks
+                ' something else fails its test instead of waiting for ever.
+                If Not Press(Dialog, m_Answer(Dialog).ToString()) Then Dialog.Close()
             End If
         Next
     End Sub
 
-    Private Shared Sub Press(ByVal Parent As Control, ByVal Text As String)
+    Private Shared Function Press(ByVal Parent As Control, ByVal Text As String) As Boolean
         For Each C As Control In Parent.Controls
             If TypeOf C Is Button AndAlso C.Text.Replace("&", "") = Text Then
                 CType(C, Button).PerformClick()
-                Return
+                Return True
             End If
-            Press(C, Text)
+            If Press(C, Text) Then Return True
         Next
-    End Sub
+        Return False
+    End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
         m_Timer.Dispose()
