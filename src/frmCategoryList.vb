@@ -28,7 +28,7 @@ Public Class frmCategoryList
   Private Sub frmEntryForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
     If Not MyParent Is Nothing Then
       With MyParent
-        .puEntryForm = Nothing
+        .puCategoryCodes = Nothing
         .chkCompCodes.Checked = False
       End With
     End If

@@ -21,7 +21,7 @@ Public Class frmClubList
   Private Sub frmEntryForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
     If Not MyParent Is Nothing Then
       With MyParent
-        .puEntryForm = Nothing
+        .puClubCodes = Nothing
         .chkClubCodes.Checked = False
       End With
     End If

@@ -1898,9 +1898,9 @@ Bad:                Entrant = "  FIX THESE MANUALLY"
             Dim E1 As Entry
             Dim S As String
             Entries.Clear()
-            Do
+            Do While I <= EntryRows
                 S = EntryForm(I, 1)
-                If S Is Nothing Or CStr(S).Trim.Length = 0 Then Exit Do
+                If S Is Nothing OrElse CStr(S).Trim.Length = 0 Then Exit Do
                 E1.ClubCode = S
                 E1.Comp = CInt(EntryForm(I, 2))
                 E1.Item = CInt(EntryForm(I, 3))
