@@ -13,8 +13,10 @@ Public Class Sandbox
     Implements IDisposable
 
     Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "DalbeRio-" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly m_KeyName As String = "Software\Evmemex Imaging\ElteNix Organiser\"
-    Private ReadOnly m_Existed As Boolean = Registry.CurrentUser.OpenSubKey(m_KeyName) IsNot Nothing
+    Private Const CompanyKey As String = "Software\Evmemex Imaging"
+    Private ReadOnly m_KeyName As String = CompanyKey & "\ElteNix Organiser\"
+    ' The first of the two keys that was not there before, to be deleted afterwards.
+    Private ReadOnly m_Created As String = {CompanyKey, m_KeyName}.FirstOrDefault(Function(K) Registry.CurrentUser.OpenSubKey(K) Is Nothing)
     Private ReadOnly m_Key As RegistryKey = Registry.CurrentUser.CreateSubKey(m_KeyName)
     Private ReadOnly m_Saved As New Dictionary(Of String, Object)
     Private ReadOnly m_RulesFolder As String = frmMain.RulesSettingsFolder
@@ -73,7 +75,7 @@ Public Class Sandbox
             m_Key.SetValue(Saved.Key, Saved.Value)
         Next
         m_Key.Close()
-        If Not m_Existed Then Registry.CurrentUser.DeleteSubKeyTree(m_KeyName)
+        If m_Created IsNot Nothing Then Registry.CurrentUser.DeleteSubKeyTree(m_Created)
         frmMain.RulesSettingsFolder = m_RulesFolder
         Directory.Delete(Root, True)
     End Sub
