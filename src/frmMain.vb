@@ -534,7 +534,7 @@ Partial Public Class frmMain
         Dim OtherSeps() As String = {"; or _", "+", "#", "%", "$", "!", "by", "-"}
         ' These are the regex forms of the separators in OtherSeps, position for position. "by"
         ' needs whitespace on both sides, so it is not found inside words.
-        Dim RSeps() As String = {"[;_]", "\+", "#", "%", "$", "!", "\sby\s", "-"}
+        Dim RSeps() As String = {"[;_]", "\+", "#", "%", "\$", "!", "\sby\s", "-"}
         Dim SepHash As Hashtable = MkHash(OtherSeps, RSeps)
         Dim Comps() As String = {"entrant name", "image title", "class", "seq. number"}
         Dim Regs() As String = {"(?<1>", "(?<2>", "(?<3>", "(?<4>"}
@@ -698,6 +698,8 @@ Partial Public Class frmMain
         Dim FI() As FileInfo = DI.GetFiles
         For Each AF In FI
             If (AF.Attributes And FileAttributes.Hidden) <> FileAttributes.Hidden Then
+                ' Every file placed, matched or sent to the manual folder, is counted here.
+                AllCnt += 1          ' *** This is the grand total
                 Dim infile As String = StripExtensions(Path.GetFileNameWithoutExtension(AF.Name))
                 ' Ext is only the last extension, while infile has had every repeated image
                 ' extension removed. A name ending ".jpg.jpg" is therefore written with a single
@@ -733,10 +735,6 @@ Partial Public Class frmMain
                         Klass = ReMapCase(Classes, Klass)
                         Klass = CStr(ClassMap(Klass))
                     End If
-                    ' This counts only files placed from a match. Files sent to the manual folder,
-                    ' including rejected entrant names, add to ManualCnt instead, because GoTo Bad
-                    ' skips this line.
-                    AllCnt += 1          ' *** This is the grand total
                     If IsNothing(Klass) OrElse Klass.Length = 0 Then
                     Else 'We know we have to create a class folder
                         ' Nesting the entrant under the class gives OutFolder\Class\Entrant after

@@ -33,6 +33,18 @@ Public Class GeneralTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub TakesTheDollarSeparatorAndCountsUnmatchedFilesAmongAllFiles()
+        Using Box As New Sandbox
+            Dim Seen = Run(Box, {"Sunset$Jane Doe.jpg", "Tree$John Smith.jpg", "Sunset.jpg", "Tree.jpg"},
+                           {"Image title", "$", "Entrant name"})
+
+            Assert.Equal({"  FIX THESE MANUALLY/Sunset.jpg", "  FIX THESE MANUALLY/Tree.jpg", "Jane Doe/Sunset.jpg", "John Smith/Tree.jpg"},
+                         Sandbox.Tree(Box.Folder("Out")))
+            Assert.Equal("Manual Fixes Needed: 2 input files did not match the template.", Seen.Last)
+        End Using
+    End Sub
+
     Private Shared ReadOnly TwoSpellings() As String = {"Sunset_Ann Lee.jpg", "Moon_Anne Lee.jpg", "Tree_Bob Roe.jpg"}
 
     <Fact>
