@@ -128,7 +128,7 @@ Public Class AssemblyInfo
     Public ReadOnly Property Version() As String
         Get
             Dim s As String = Me.myType.Assembly.GetName.Version.ToString
-            s = s.Substring(0, s.Length - 2)
+            s = s.Substring(0, s.LastIndexOf("."))
             Return s
         End Get
     End Property

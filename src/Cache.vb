@@ -59,7 +59,7 @@ Public Class Cache
       Try
         Me.m_KeyObj = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(Me.m_KeyName, True)
         If Me.m_KeyObj Is Nothing Then
-          Me.m_KeyObj = Microsoft.Win32.Registry.LocalMachine.CreateSubKey(Me.m_KeyName)
+          Microsoft.Win32.Registry.LocalMachine.CreateSubKey(Me.m_KeyName).Close()
           Me.m_KeyObj = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(Me.m_KeyName, True)
         End If
       Catch ex As Exception

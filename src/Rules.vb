@@ -261,6 +261,11 @@ Public Class Rules
         Catch ex As Exception
             Dim S As String
             S = ex.Message
+            ' The file is released; closing may meet the same write error, which the message tells.
+            Try
+                If RulesFile IsNot Nothing Then RulesFile.Close()
+            Catch
+            End Try
             MsgBox(S, MsgBoxStyle.Critical, "Error Saving Settings")
         End Try
 
