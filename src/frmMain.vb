@@ -332,8 +332,7 @@ Partial Public Class frmMain
 
         With fbdInputFolder
             .Description = "Select the folder containing the images to organise."
-            .ShowDialog()
-            Folder = .SelectedPath
+            If .ShowDialog() = DialogResult.OK Then Folder = .SelectedPath Else Folder = ""
 
             If Folder.Length = 0 Then
                 'OK.  User selected Cancel
@@ -363,8 +362,7 @@ Partial Public Class frmMain
 
         With fbdOutputFolder
             .Description = "Select (or create) a folder for the reorganisation."
-            .ShowDialog()
-            Folder = .SelectedPath
+            If .ShowDialog() = DialogResult.OK Then Folder = .SelectedPath Else Folder = ""
 
             If Folder.Length = 0 Then
                 'OK.  User selected cancel
@@ -865,8 +863,7 @@ Bad:                Entrant = "  FIX THESE MANUALLY"
 
         With fbdInputFolder
             .Description = "Select the folder containing the folders to organise."
-            .ShowDialog()
-            Folder = .SelectedPath
+            If .ShowDialog() = DialogResult.OK Then Folder = .SelectedPath Else Folder = ""
 
             If Folder.Length = 0 Then
                 'OK.  User selected Cancel
@@ -888,8 +885,7 @@ Bad:                Entrant = "  FIX THESE MANUALLY"
 
         With fbdOutputFolder
             .Description = "Select (or create) a folder for the reorganisation."
-            .ShowDialog()
-            Folder = .SelectedPath
+            If .ShowDialog() = DialogResult.OK Then Folder = .SelectedPath Else Folder = ""
             If Folder.Length = 0 Then
                 'OK.  User selected cancel
             Else
@@ -937,18 +933,20 @@ Bad:                Entrant = "  FIX THESE MANUALLY"
 
         ' Depth 2 means the input is one club's folder; otherwise every sub-folder is processed as
         ' a club.
-        If Depth = 2 Then
-            ProcessClub(R, DI, Log, OFolder)
-        Else
-            Dim D1() As DirectoryInfo
-            D1 = DI.GetDirectories
-            Dim d2 As DirectoryInfo
-            For Each d2 In D1
-                ProcessClub(R, d2, Log, OFolder)
-            Next
-        End If
-
-        Log.Close()
+        Try
+            If Depth = 2 Then
+                ProcessClub(R, DI, Log, OFolder)
+            Else
+                Dim D1() As DirectoryInfo
+                D1 = DI.GetDirectories
+                Dim d2 As DirectoryInfo
+                For Each d2 In D1
+                    ProcessClub(R, d2, Log, OFolder)
+                Next
+            End If
+        Finally
+            Log.Close()
+        End Try
 
 
         MsgBox("Done.")
@@ -1253,7 +1251,9 @@ Bad:                Entrant = "  FIX THESE MANUALLY"
         Dim j As Integer = 0
         Dim f As FileInfo
         For Each f In fi
-            If s2.Length = 0 Then
+            If (f.Attributes And FileAttributes.Hidden) = FileAttributes.Hidden Then
+                'Hidden files are ignored, as the log says
+            ElseIf s2.Length = 0 Then
                 If f.Extension.ToLower.Equals(s1) Then
                     fo(j) = f : j += 1
                 End If
@@ -1263,6 +1263,7 @@ Bad:                Entrant = "  FIX THESE MANUALLY"
                 End If
             End If
         Next
+        ReDim Preserve fo(j - 1)
         Return fo
     End Function
 
@@ -1285,8 +1286,9 @@ Bad:                Entrant = "  FIX THESE MANUALLY"
             End If
         End With
 
-        FilterFiles(f1, ".jpg")
-        FilterFiles(f3, ".tif", ".tiff")
+        f1 = FilterFiles(f1, ".jpg")
+        f2 = FilterFiles(f2, ".jpeg")
+        f3 = FilterFiles(f3, ".tif", ".tiff")
 
         Dim fTotal As Integer = CountF(f1) + CountF(f2) + CountF(f3)
         If fTotal = 0 Then Return Nothing			 'No allowed files
@@ -1499,8 +1501,7 @@ Bad:                Entrant = "  FIX THESE MANUALLY"
             .Title = "Select the Club/Category Code file"
             .Filter = "Excel files (*.xls)|*.xls|All files (*.*)|*.*"
             .InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
-            .ShowDialog()
-            FName = .FileName
+            If .ShowDialog() = DialogResult.OK Then FName = .FileName Else FName = ""
             If FName.Length = 0 Then
                 'OK.  User selected Cancel
             Else
@@ -1516,8 +1517,7 @@ Bad:                Entrant = "  FIX THESE MANUALLY"
             .Title = "Select the Club's Entry Form file"
             .Filter = "Excel files (*.xls)|*.xls|All files (*.*)|*.*"
             .InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
-            .ShowDialog()
-            FName = .FileName
+            If .ShowDialog() = DialogResult.OK Then FName = .FileName Else FName = ""
             If FName.Length = 0 Then
                 'OK.  User selected Cancel
             Else
@@ -1532,8 +1532,7 @@ Bad:                Entrant = "  FIX THESE MANUALLY"
 
         With fbdInputFolder
             .Description = "Select the folder containing the club's images."
-            .ShowDialog()
-            Folder = .SelectedPath
+            If .ShowDialog() = DialogResult.OK Then Folder = .SelectedPath Else Folder = ""
 
             If Folder.Length = 0 Then
                 'OK.  User selected Cancel
@@ -1551,8 +1550,7 @@ Bad:                Entrant = "  FIX THESE MANUALLY"
 
         With fbdOutputFolder
             .Description = "Select a folder to hold the competition(s)"
-            .ShowDialog()
-            Folder = .SelectedPath
+            If .ShowDialog() = DialogResult.OK Then Folder = .SelectedPath Else Folder = ""
 
             If Folder.Length = 0 Then
                 txtLCPUFolder.Text = ""
