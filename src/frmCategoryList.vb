@@ -25,7 +25,7 @@ Public Class frmCategoryList
   ''' <summary>
   ''' Unticks the main window's checkbox so it matches the closed list.
   ''' </summary>
-  Private Sub frmEntryForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+  Private Sub frmCategoryList_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
     If Not MyParent Is Nothing Then
       With MyParent
         .puCategoryCodes = Nothing

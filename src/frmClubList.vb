@@ -18,7 +18,7 @@ Public Class frmClubList
   ''' <summary>
   ''' Unticks the main window's club checkbox so it matches the closed list.
   ''' </summary>
-  Private Sub frmEntryForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+  Private Sub frmClubList_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
     If Not MyParent Is Nothing Then
       With MyParent
         .puClubCodes = Nothing

@@ -10,7 +10,7 @@ Partial Public Class frmFileList
 
     Private MyParent As frmMain
 
-    Private Sub frmEntryForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmFileList_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Me.Top = 250
         Me.Left = 700
     End Sub
@@ -26,7 +26,7 @@ Partial Public Class frmFileList
     ''' Clears the main form's reference and unticks its checkbox, so the main form stops using this
     ''' closed window.
     ''' </summary>
-    Private Sub frmEntryForm_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+    Private Sub frmFileList_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         If Not MyParent Is Nothing Then
             With MyParent
                 .puFileList = Nothing

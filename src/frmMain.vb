@@ -157,7 +157,7 @@ Partial Public Class frmMain
         gInitialised = True
     End Sub
 
-    Private Sub TabControl1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tcMain.SelectedIndexChanged
+    Private Sub tcMain_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tcMain.SelectedIndexChanged
         ' This switches on each page's TabIndex property, not its position. tpGeneral is 0, tpLCPU
         ' 1 and tabLIC 2, so removing tpLCPU does not shift the cases.
         Select Case tcMain.SelectedTab.TabIndex
@@ -1333,23 +1333,23 @@ Bad:                Entrant = "  FIX THESE MANUALLY"
         Implements IComparable
         Public Property Comp() As String
             Get
-                Return m_s
+                Return m_Comp
             End Get
             Set(ByVal Value As String)
-                m_s = Value
+                m_Comp = Value
             End Set
         End Property
         Public Property CompDate() As Date
             Get
-                Return m_d
+                Return m_CompDate
             End Get
             Set(ByVal Value As Date)
-                m_d = Value
+                m_CompDate = Value
             End Set
         End Property
 
-        Private m_s As String
-        Private m_d As Date
+        Private m_Comp As String
+        Private m_CompDate As Date
 
         Public Function CompareTo(ByVal obj As Object) As Integer Implements System.IComparable.CompareTo
             If TypeOf (obj) IsNot frmMain.CompAndDate Then Throw New ArgumentException("Object is not a CompAndDate")
