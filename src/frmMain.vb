@@ -618,9 +618,9 @@ Partial Public Class frmMain
                 Dim infile As String = StripExtensions(Path.GetFileNameWithoutExtension(f.Name))
                 Dim M As Match = RE.Match(infile)
                 If M.Success Then
-                    If M.Groups(1).Success Then     'Entrant name may be present in filename
+                    If M.Groups(EIX).Success Then     'Entrant name may be present in filename
 
-                        Dim Entrant As String = M.Groups(1).Value.Trim
+                        Dim Entrant As String = M.Groups(EIX).Value.Trim
                         ' Entrants stays sorted under the case-insensitive comparer. ReMapCase in
                         ' Pass2 depends on that order for its BinarySearch.
                         Dim Entrantix As Integer = Entrants.BinarySearch(Entrant, CICompare)
@@ -637,8 +637,8 @@ Partial Public Class frmMain
                             Entrants.Insert(Entrantix, MoreCaps(S1, Entrant))
                         End If
                     End If
-                    If M.Groups(3).Success Then 'Class may also be present in filename
-                        Dim Klass As String = M.Groups(3).Value
+                    If M.Groups(CIX).Success Then 'Class may also be present in filename
+                        Dim Klass As String = M.Groups(CIX).Value
                         Dim Klassix As Integer = Classes.BinarySearch(Klass, CICompare)
                         If Klassix < 0 Then
                             Klassix = Not (Klassix)
@@ -709,9 +709,9 @@ Partial Public Class frmMain
 
                 M = RE.Match(infile)
                 If M.Success Then
-                    If M.Groups(1).Success Then     'Entrant name may be present in filename
+                    If M.Groups(EIX).Success Then     'Entrant name may be present in filename
 
-                        Entrant = M.Groups(1).Value.Trim
+                        Entrant = M.Groups(EIX).Value.Trim
                         ' The name is brought to the spelling stored by Pass1 before the lookup,
                         ' because EntrantMap keys use that spelling. An empty result after mapping
                         ' sends the file to the manual folder.
@@ -719,17 +719,17 @@ Partial Public Class frmMain
                         Entrant = CStr(EntrantMap(Entrant))
                         If Entrant.Length = 0 Then GoTo Bad	 'Rejected entrant name
                     End If
-                    If M.Groups(2).Success Then	'Image title
+                    If M.Groups(TIX).Success Then	'Image title
                         Dim Pre As String = ""
-                        If M.Groups(4).Success Then 'Seq. number
+                        If M.Groups(SIX).Success Then 'Seq. number
                             ' Example: seq. number 201 and title "Sunset" give FileName
                             ' "201_Sunset".
-                            Pre = M.Groups(4).Value & "_"
+                            Pre = M.Groups(SIX).Value & "_"
                         End If
-                        FileName = Pre & M.Groups(2).Value.Trim
+                        FileName = Pre & M.Groups(TIX).Value.Trim
                     End If
-                    If M.Groups(3).Success Then 'Class may also be present in filename
-                        Klass = M.Groups(3).Value
+                    If M.Groups(CIX).Success Then 'Class may also be present in filename
+                        Klass = M.Groups(CIX).Value
                         Klass = ReMapCase(Classes, Klass)
                         Klass = CStr(ClassMap(Klass))
                     End If
