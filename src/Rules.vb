@@ -763,7 +763,6 @@ Public Class Rules
 
     Private Function isInList(ByVal s As String, ByVal list As String) As String
         'Value, s, must match an entry in the list using a case-blind comparison
-        Dim i As Integer = 0
 
         s = s.ToLower
         list = list.ToLower

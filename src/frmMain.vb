@@ -224,11 +224,7 @@ Partial Public Class frmMain
     Private Sub btnRun_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRun.Click
         Dim OFolder As String
 
-        Dim Comps() As String
-        Dim SortedComps(1) As String
-        SortedComps(0) = "Entrant name"
-        SortedComps(1) = "Image title"
-        Comps = SortedComps
+        Dim Comps() As String = {"Entrant name", "Image title"}
 
         If txtInputFolder.Text.Length = 0 OrElse txtOutputFolder.Text.Length = 0 Then
             MsgBox("Please select an input folder and output folder.", MsgBoxStyle.Exclamation + MsgBoxStyle.OKOnly, "Select Folders")
@@ -260,7 +256,7 @@ Partial Public Class frmMain
             End If
         End If
 
-        Dim V As Object
+        Dim V As Integer
         Dim Flds() As String
         ' A non-negative V is the number of template fields.
         V = CheckFields(Flds)
@@ -268,7 +264,7 @@ Partial Public Class frmMain
             MsgBox("All fields in the template must be different.", MsgBoxStyle.Exclamation + MsgBoxStyle.OKOnly, "Template Field Error")
             Exit Sub
         End If
-        Select Case CheckSeps(CInt(V))
+        Select Case CheckSeps(V)
             Case Is > 0
                 MsgBox("Separator is missing between fields.", MsgBoxStyle.Exclamation + MsgBoxStyle.OKOnly, "Template Field Error")
                 Exit Sub
@@ -303,7 +299,6 @@ Partial Public Class frmMain
             Dim AllCount As Integer = 0
             Dim ManualCount As Integer = 0
 
-            Dim DIOut As New DirectoryInfo(Folder)
             Pass2(DI1, Folder, ManualCount, AllCount)
 
             Dim Report As String
@@ -683,8 +678,6 @@ Partial Public Class frmMain
         ' This uses REString from Pass1, so Pass1 must have run first with the same template.
         Dim RE As Regex = New Regex(REString, RegexOptions.IgnoreCase + RegexOptions.Compiled)
 
-        Dim CICompare As New CaseInsensitiveComparer
-
         Dim UniqueClasses As ArrayList = GetUnique(ClassMap)
         Dim M As Match
         Dim O As Object
@@ -895,12 +888,6 @@ Bad:                Entrant = "  FIX THESE MANUALLY"
     End Sub
 
     Private Sub btnRunLIC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRunLIC.Click
-
-        Dim Comps() As String
-        Dim SortedComps(1) As String
-        SortedComps(0) = "Entrant name"
-        SortedComps(1) = "Image title"
-        Comps = SortedComps
 
         ' CheckFolders2 may empty the output folder before the rules are checked.
         If Not CheckFolders1() Then Exit Sub
@@ -1405,7 +1392,7 @@ Bad:                Entrant = "  FIX THESE MANUALLY"
             Dim x As Integer = 0
 
             For Each C In AL
-                SS(x) = CType(AL(x), CompAndDate).Comp : x += 1
+                SS(x) = C.Comp : x += 1
             Next
 
             Return SS
@@ -1673,7 +1660,7 @@ Bad:                Entrant = "  FIX THESE MANUALLY"
                         ' FileDetails is a structure, so File is a copy. It is written back into
                         ' ImageFiles for the flag to persist.
                         File.PF = PFlag.OK
-                        ImageFiles(CType(IX, Integer)) = File
+                        ImageFiles(IndexNum) = File
                         Dim Filepath As String
                         Try
                             ' Example: EntryCode ABC142, title "Sunset" and entrant Jane Doe give
@@ -1943,9 +1930,8 @@ Bad:                Entrant = "  FIX THESE MANUALLY"
         DeleteEmptyRows(Sheet, App)
         Dim i As Integer = 1
         Dim C As Object = Sheet.UsedRange.Value
-        Dim r, c1 As Integer, key As Object, Val As String, rs As Integer
+        Dim r As Integer, key As Object, Val As String, rs As Integer
         rs = C.getlength(0)
-        c1 = C.getlength(1)
         If CType(CType(App, Object).istext(Sheet.Range("A1")), Boolean) Then i = 2
 
         For r = i To rs
@@ -1967,7 +1953,7 @@ Bad:                Entrant = "  FIX THESE MANUALLY"
         If puErrorLog Is Nothing Then Exit Sub
         ' The log is named after the club and written to the output folder.
         Dim RptPath As String = Path.Combine(txtLCPUFolder.Text, ThisClub & " Log.txt")
-        Dim SW As New StreamWriter(Path.Combine(txtLCPUFolder.Text, ThisClub & " Log.txt"))
+        Dim SW As New StreamWriter(RptPath)
         SW.Write(puErrorLog.GetReport)
         SW.Close()
     End Sub
